@@ -88,6 +88,33 @@ Public Class MSO_Manager
         mso.RemoveAllUsers()
     End Sub
 
+    ''' <summary>
+    ''' Enrols one member's two templates in the MSO and logs "OK:id" or the error.
+    ''' </summary>
+    Public Sub SetMSOUser(memberInfo As Members_Finger_Info)
+        Dim results As Integer
+        Dim memberID As String = memberInfo.MemberID
+        Dim finger1 As Byte() = memberInfo.MemberFingerOne
+        Dim finger2 As Byte() = memberInfo.MemberFingerTwo
+        ' -99 marks a row not sent to the device because its ID is not numeric. That row
+        ' is still logged as an error and still added to the list.
+        results = -99
+        If IsNumeric(memberID) AndAlso (finger1 IsNot Nothing And finger2 IsNot Nothing) Then
+            ' The member ID fills all three identity fields on the device.
+            results = mso.adduserTemplate(memberID, memberID, memberID, finger1, finger2)
+        End If
+
+        Application.DoEvents()
+
+        If results = 0 Then
+            MainMDL.WriteLogs("OK:" & memberID)
+
+
+        Else
+            MainMDL.WriteLogs("Error" & results.ToString & ":" & mso.LastError)
+        End If
+    End Sub
+
     Public Function GetAllUsersFromDatabase() As List(Of Members_Finger_Info)
 
         Dim results As Integer
@@ -134,23 +161,7 @@ Public Class MSO_Manager
                 memberInfo.MemberID = memberID
                 memberInfo.MemberFirstName = first_name
                 memberInfo.MemberLastName = last_name
-                ' -99 marks a row not sent to the device because its ID is not numeric. That row
-                ' is still logged as an error and still added to the list.
-                results = -99
-                If IsNumeric(memberID) AndAlso (finger1 IsNot Nothing And finger2 IsNot Nothing) Then
-                    ' The member ID fills all three identity fields on the device.
-                    results = mso.adduserTemplate(memberID, memberID, memberID, finger1, finger2)
-                End If
-
-                Application.DoEvents()
-
-                If results = 0 Then
-                    MainMDL.WriteLogs("OK:" & memberID)
-
-
-                Else
-                    MainMDL.WriteLogs("Error" & results.ToString & ":" & mso.LastError)
-                End If
+                SetMSOUser(memberInfo)
 
                 usersList.Add(memberInfo)
                 ' Device capacity is queried only beyond 500 rows, and then once per row. Once

@@ -785,7 +785,7 @@ ReadResults:
         mso_manager.Start_MSO()
     End Sub
     Public Sub Stop_MSO()
-
+        mso_manager.Stop_MSO()
     End Sub
 
 

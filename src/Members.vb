@@ -1,5 +1,18 @@
 Imports System.IO, Newtonsoft.Json, System.Drawing, System.Net
 
+Public Class Members
+    Public MemberID As Integer = 0
+    Public MemberFName As String = String.Empty
+    Public MemberLName As String = String.Empty
+    Public MemberIsValid As Boolean = False
+    Public MemberStatus As Enumerates.MEMBER_STATUS = Enumerates.MEMBER_STATUS.NONE
+    Public MemberImage As Byte() = Nothing
+    ''' <summary>
+    ''' Unlike the other fields this starts as Nothing; assign a list first.
+    ''' </summary>
+    Public AllowedClasses As List(Of Classes)
+End Class
+
 Public Class Configuration
     Public MSO_IDENT As String = String.Empty
     Public EXIT_COUNT As Integer = 0
@@ -64,6 +77,10 @@ Public Class Enumerates
     Enum FunctionResponse
         OK
         ERROR_HAPPENED
+    End Enum
+
+    Enum LogType
+        ATTENDANCE
     End Enum
 
     Enum INFO_TITLE

@@ -11,7 +11,7 @@ Public Class SettingsFrm
         myConf = MainMDL.GetConf()
         Dim AllLines As New List(Of String)
         Dim filePath As String = String.Empty
-        filePath = myConf.ConfigurationPath()
+        filePath = myConf.ConfigurationPath
         AllLines = myConf.ConfigurationFileContent
         Dim indexOfAPP As Integer = -1
 

@@ -1,0 +1,72 @@
+Public Class MainFrmTests
+    <Fact>
+    Public Sub Start_LoadsTheCachedClassesAndMembers()
+        Kiosk.Reset()
+        Assert.True(Kiosk.LoadCaches())
+        Dim rana As Instructors = MainMDL.InstructorsDict("1000004")
+        Assert.Equal({"Rana", "Haddad"}, {rana.FirstName, rana.LastName})
+        Assert.Equal({"7", "8", "9"}, rana.ClassesList.Select(Function(c) c.ClassID))
+        Assert.Equal("Spin", MainMDL.ClassesDict("9").ClassName)
+        Assert.Equal({"ACTIVE", "INACTIVE", "ACCESS_DENIED"}, {"42", "43", "44"}.Select(Function(id) MainMDL.MembersDict(id).MemberStatus.ToString))
+    End Sub
+
+    <Fact>
+    Public Sub InstructorScan_ShowsTheInstructorsClassesOrFingerNotDetected()
+        Kiosk.Reset()
+        Kiosk.Enrol("1000004")
+        Dim frm As MainFrm = Kiosk.Start()
+        Dim texts As New List(Of String)
+        AddHandler frm.info_lbl.TextChanged, Sub() texts.Add(frm.info_lbl.Text)
+        Try
+            Kiosk.Place("nobody")
+            Assert.True(Kiosk.WaitFor(Function() texts.Contains("Kindly Scan your finger...  ")))
+            Assert.Equal({"Finger Not Detected !!! ", "Instructor Not Found", "Kindly Scan your finger...  "}, texts)
+            Assert.False(frm.instructor_panel.Visible)
+
+            Kiosk.Place("1000004-2")
+            Assert.True(Kiosk.WaitFor(Function() frm.instructor_panel.Visible))
+            Assert.Equal("Welcome Rana Haddad ", frm.info_lbl.Text)
+            ' Only the first class of each name is listed.
+            Assert.Equal({"7: Yoga", "9: Spin"}, frm.classes_list.DataSource)
+        Finally
+            Kiosk.Stop(frm)
+        End Try
+    End Sub
+
+    <Theory>
+    <InlineData("", "Configuration File Missing")>
+    <InlineData("no-such-sensor", "Error: Kindly check connection to MSO  ")>
+    Public Sub Start_SaysWhenTheSensorIsNotThere(ident As String, message As String)
+        Kiosk.Reset("mso_ident;" & ident)
+        Dim frm As MainFrm = Kiosk.Start()
+        Kiosk.Stop(frm)
+        Assert.Equal(message, frm.info_lbl.Text)
+    End Sub
+
+    <Fact>
+    Public Sub GetConf_ReadsEveryKey()
+        Kiosk.Reset("exit_count;3", "update_interval;2000", "is_debug;2", "access_database;db\tm.db", "first_use;1",
+                    "class_timeout_in_minutes;45", "get_classes_api;http://c", "get_members_api;http://m",
+                    "members_validity_api;http://v", "server_link;http://s", "access_server;srv", "access_username;u",
+                    "access_password;p", "access_table_name;t")
+        Dim conf As Configuration = MainMDL.GetConf()
+        Assert.Equal({Kiosk.Sensor, "db\tm.db", "45", "http://c", "http://m", "http://v", "http://s", "srv", "u", "p", "t"},
+                     {conf.MSO_IDENT, conf.AccessDB, conf.ClassTimeoutInMinutes, conf.ClassesAPI, conf.MembersAPI,
+                      conf.IsMemberValidAPI, conf.ApiServer, conf.AccessServer, conf.AccessLogin, conf.AccessPassword, conf.AccessTable})
+        Assert.Equal({3, 2000}, {conf.EXIT_COUNT, conf.UPDATE_INTERVAL})
+        Assert.True(conf.isDebug And conf.FirstUse)
+        Kiosk.Reset("is_debug;0")
+        Assert.False(MainMDL.GetConf().isDebug Or MainMDL.GetConf().FirstUse)
+    End Sub
+
+    <Fact>
+    Public Sub SetMSOUser_EnrolsOneMembersTwoTemplates()
+        Kiosk.Reset()
+        MainMDL.ConnectMSO()
+        MainMDL.SetMSOUser(New Members_Finger_Info With {.MemberID = "42", .MemberFingerOne = {1, 2}, .MemberFingerTwo = {3, 4}})
+        MainMDL.SetMSOUser(New Members_Finger_Info With {.MemberID = "x7", .MemberFingerOne = {5}, .MemberFingerTwo = {6}})
+        Assert.Equal({"42"}, MainMDL.GetUsersFromMso())
+        Assert.Equal({3, 4}, File.ReadAllBytes(Path.Combine(Kiosk.Sensor, "42.2")))
+        Assert.Equal({"OK:42", "Error-99:"}, Kiosk.Log("Log_" & Now.ToString("dd_MM_yyyy") & ".dat").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries))
+    End Sub
+End Class
