@@ -320,7 +320,7 @@ Public Class MainFrm
     End Sub
 
     Private Sub SendCloseClassInformation(classID, ClassOpenDate, ClassCloseDate)
-        EndClass(classID, ClassCloseDate, ClassCloseDate)
+        EndClass(classID, ClassOpenDate, ClassCloseDate)
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs)

@@ -160,7 +160,7 @@ Module MainMDL
 
         PostData.Add("members", jMember)
 
-        _server = "http://203.0.113.10:8090/wizard_api/index.php?r=club/InsertActivities"
+        _server = _config.InsertActivitiesAPI
 
         Dim _uri As String = _server
 
@@ -753,6 +753,8 @@ ReadResults:
                 config.MembersAPI = conf.Split(";")(1).Trim
             ElseIf conf.Split(";")(0) = "members_validity_api" Then
                 config.IsMemberValidAPI = conf.Split(";")(1).Trim
+            ElseIf conf.Split(";")(0) = "insert_activities_api" Then
+                config.InsertActivitiesAPI = conf.Split(";")(1).Trim
             ElseIf conf.Split(";")(0) = "server_link" Then
                 config.ApiServer = conf.Split(";")(1).Trim
             End If

@@ -37,6 +37,7 @@ Public Class Configuration
     Public ClassesAPI As String = String.Empty
     Public MembersAPI As String = String.Empty
     Public IsMemberValidAPI As String = String.Empty
+    Public InsertActivitiesAPI As String = String.Empty
     Public ClassesAPIResultPath As String = String.Empty
     Public MembersAPIResultPath As String = String.Empty
     Public IsMemberValidAPIResultPath As String = String.Empty

@@ -41,8 +41,9 @@ Module Kiosk
         MainMDL.InstructorFormActivated = False
     End Sub
 
-    Public Function LoadCaches() As Boolean
-        Return MainMDL.GetLatestData(Enumerates.INFO_TITLE.MEMBERS, False, MainMDL.GetConf(), "")
+    ''' <summary>Loads the data as the start does, which downloads it first when server_link answers.</summary>
+    Public Function LoadData() As Boolean
+        Return MainMDL.GetLatestData(Enumerates.INFO_TITLE.MEMBERS, True, MainMDL.GetConf(), "")
     End Function
 
     ''' <summary>Enrols id in the sensor stand-in with the templates "id-1" and "id-2".</summary>
@@ -81,8 +82,8 @@ Module Kiosk
         frm.Close()
     End Sub
 
-    ''' <summary>Calls a form's event handler as its Handles clause does.</summary>
-    Public Sub Fire(frm As Form, handler As String)
-        frm.GetType().GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, {frm, EventArgs.Empty})
+    ''' <summary>Calls a form's private method; with no arguments, an event handler as its Handles clause does.</summary>
+    Public Sub Fire(frm As Form, method As String, ParamArray args() As Object)
+        frm.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, If(args.Length = 0, {frm, EventArgs.Empty}, args))
     End Sub
 End Module

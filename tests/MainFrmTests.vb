@@ -1,8 +1,8 @@
 Public Class MainFrmTests
     <Fact>
-    Public Sub Start_LoadsTheCachedClassesAndMembers()
+    Public Sub Start_Offline_LoadsTheCachedClassesAndMembers()
         Kiosk.Reset()
-        Assert.True(Kiosk.LoadCaches())
+        Assert.True(Kiosk.LoadData())
         Dim rana As Instructors = MainMDL.InstructorsDict("1000004")
         Assert.Equal({"Rana", "Haddad"}, {rana.FirstName, rana.LastName})
         Assert.Equal({"7", "8", "9"}, rana.ClassesList.Select(Function(c) c.ClassID))
