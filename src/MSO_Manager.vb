@@ -120,7 +120,7 @@ Public Class MSO_Manager
         Dim results As Integer
         Dim txt As String
         Dim usersList As New List(Of Members_Finger_Info)
-        txt = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=D:\Database\tm.mdb"
+        txt = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & MainMDL.GetConf().AccessDB
         Dim Conn As New Data.OleDb.OleDbConnection(txt)
         Conn.Open()
 

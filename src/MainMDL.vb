@@ -799,7 +799,7 @@ ReadResults:
 
 
         Dim con As String
-        con = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=D:\Database\tm.mdb"
+        con = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & _conf.AccessDB
         Dim oCon As OleDbConnection
         oCon = New OleDbConnection
         oCon.ConnectionString = con

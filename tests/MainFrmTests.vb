@@ -37,10 +37,11 @@ Public Class MainFrmTests
     <InlineData("", "Configuration File Missing")>
     <InlineData("no-such-sensor", "Error: Kindly check connection to MSO  ")>
     Public Sub Start_SaysWhenTheSensorIsNotThere(ident As String, message As String)
-        Kiosk.Reset("mso_ident;" & ident)
+        Kiosk.Reset("mso_ident;" & ident, "first_use;1")
         Dim frm As MainFrm = Kiosk.Start()
         Kiosk.Stop(frm)
         Assert.Equal(message, frm.info_lbl.Text)
+        Assert.EndsWith("MAX LIMIT REACHED", frm.update_label.Text)
     End Sub
 
     <Fact>
