@@ -158,10 +158,10 @@ Public Class MembersFrm
         ' listed or counted.
         If memberID.Trim = "0" Then
         Else
-            ' Matching is on full name, so a name is listed once however often it is scanned. The
-            ' count is therefore the number of distinct names.
-            If Not members_access_lstbox.Items.Contains(memberFullName) Then
-                members_access_lstbox.Items.Add(memberFullName)
+            ' Items are "id:first last", so a member is listed once however often it is scanned.
+            ' The count is therefore the number of distinct members.
+            If Not members_access_lstbox.Items.Contains(memberID + ":" + memberFullName) Then
+                members_access_lstbox.Items.Add(memberID + ":" + memberFullName)
             End If
         End If
 
@@ -181,8 +181,10 @@ Public Class MembersFrm
     End Sub
 
     Private Function ByteImageToImage(ByVal byteImage As Byte()) As Drawing.Image
-
-        Return Nothing
+        If byteImage Is Nothing Then
+            Return Nothing
+        End If
+        Return Drawing.Image.FromStream(New MemoryStream(byteImage))
     End Function
 
     ''' <summary>
@@ -245,23 +247,21 @@ Public Class MembersFrm
                     issueType = Enumerates.MemberIssueType.ACCESS_DENIED
                 End If
 
-                ' The file <memberID>.txt holds ';'-separated class IDs on its first line. A first
-                ' line without ';' leaves the status-based result unchanged.
+                ' The file <memberID>.txt holds ';'-separated class IDs on its first line, or a
+                ' single class ID.
                 If File.Exists(membersDirectory + _memberID + ".txt") Then
                     Dim lines As New List(Of String)
                     lines = File.ReadAllLines((membersDirectory + _memberID + ".txt")).ToList()
                     If lines.First().Trim.Length > 0 Then
-                        If lines.First().Contains(";") Then
-                            Dim classes = lines.First().Split(";")
-                            If classes.Contains(ClassID) Then
-                                WriteToTmpFile(id, fname, lname)
-                                issueType = Enumerates.MemberIssueType.OK
-                                FinishEnrollStage(id, fname, lname)
-                            Else
-                                WriteToTmpFile(id, fname, lname)
-                                issueType = Enumerates.MemberIssueType.PAYMENT_ISSUE
-                                FinishEnrollStage(id, fname, lname)
-                            End If
+                        Dim classes = lines.First().Split(";")
+                        If classes.Contains(ClassID) Then
+                            WriteToTmpFile(id, fname, lname)
+                            issueType = Enumerates.MemberIssueType.OK
+                            FinishEnrollStage(id, fname, lname)
+                        Else
+                            WriteToTmpFile(id, fname, lname)
+                            issueType = Enumerates.MemberIssueType.PAYMENT_ISSUE
+                            FinishEnrollStage(id, fname, lname)
                         End If
                     End If
                 Else
@@ -359,16 +359,16 @@ Public Class MembersFrm
     End Sub
 
     Private Sub MembersFrm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
-
+        MainThread.Abort()
     End Sub
 
     Private Sub members_access_lstbox_Click(sender As Object, e As EventArgs) Handles members_access_lstbox.Click
         If members_access_lstbox.Items.Count = 0 Then
             Exit Sub
         End If
-        Dim memberFullNAme As String = members_access_lstbox.Items(members_access_lstbox.SelectedIndex).ToString.Split(":")(1)
+        Dim memberID As String = members_access_lstbox.Items(members_access_lstbox.SelectedIndex).ToString.Split(":")(0)
         Dim memberObj As Members = Nothing
-        MainMDL.MembersDict.TryGetValue(memberFullNAme, memberObj)
+        MainMDL.MembersDict.TryGetValue(memberID, memberObj)
 
         If Not memberObj Is Nothing Then
             DisplayMemberInfo(memberObj.MemberID, memberObj.MemberFName + " " + memberObj.MemberLName, memberObj.MemberIsValid, ByteImageToImage(memberObj.MemberImage))

@@ -6,7 +6,7 @@ Imports System.Windows.Forms
 ''' <summary>
 ''' Lays out the kiosk's files beside the test runner, which is Application.StartupPath, with a
 ''' sensor stand-in folder, cached classes (instructor 1000004 teaches 7 Yoga, 8 Yoga and 9 Spin)
-''' and cached members (42 active, 43 stopped, 44 access denied).
+''' and cached members (43 stopped, 44 access denied, 42 and 45 to 47 active).
 ''' </summary>
 Module Kiosk
     Public ReadOnly Root As String = Application.StartupPath
@@ -29,7 +29,8 @@ Module Kiosk
         Dim classes = From c In {"7;Yoga", "8;Yoga", "9;Spin"} Select String.Format(
             "{{""class_def_id"":""{0}"",""class_def_name"":""{1}"",""instructor_id"":""1000004"",""instructor_name"":""Rana Haddad""}}", c.Split(";"c))
         File.WriteAllText(Path.Combine(Settings, "api_class.txt"), "{""class_definition"":[" & String.Join(",", classes) & "]}")
-        Dim members = From m In {"42;Ana;Lopez;Active", "43;Omar;Khalil;Stopped", "44;Lina;Aziz;Access Denied"} Select String.Format(
+        Dim members = From m In {"42;Ana;Lopez;Active", "43;Omar;Khalil;Stopped", "44;Lina;Aziz;Access Denied",
+                                 "45;Dana;Saleh;Active", "46;Sami;Nasser;Active", "47;Rami;Aziz;Active"} Select String.Format(
             "{{""member_id"":""{0}"",""first_name"":""{1}"",""family_name"":""{2}"",""member_status"":""{3}""}}", m.Split(";"c))
         File.WriteAllText(Path.Combine(Settings, "api_members.txt"), "{""Members"":[" & String.Join(",", members) & "]}")
         File.WriteAllText(Path.Combine(Settings, "api_members_validity.txt"), "")
