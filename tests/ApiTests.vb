@@ -55,4 +55,10 @@ Public Class ApiTests
         MainMDL.EndClass(8, "2026-12-15 12:00:00", "2026-12-15 13:00:00")
         Assert.Equal("43;2026-12-15 12:05:00;0;", File.ReadAllText(classLog).TrimEnd())
     End Sub
+    <Fact>
+    Public Sub SendRequest_SendsTheBodyAndReturnsTheReply()
+        Dim body As Byte() = Text.Encoding.UTF8.GetBytes("class_def_id=5&class_notes=a+note")
+        Assert.Equal("1", MainMDL.SendRequest(New Uri(MainMDL.GetConf().InsertActivitiesAPI), body, "application/x-www-form-urlencoded", "POST"))
+        Assert.StartsWith("class_def_id=5" & vbTab & "class_open=" & vbTab & "class_close=" & vbTab & "class_notes=a note", File.ReadAllText(Path.Combine(data, "activities.txt")))
+    End Sub
 End Class

@@ -70,4 +70,53 @@ Public Class MainFrmTests
         Assert.Equal({3, 4}, File.ReadAllBytes(Path.Combine(Kiosk.Sensor, "42.2")))
         Assert.Equal({"OK:42", "Error-99:"}, Kiosk.Log("Log_" & Now.ToString("dd_MM_yyyy") & ".dat").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries))
     End Sub
+    <Fact>
+    Public Sub DebugButton_ShowsTheTestInstructor_AndCancelGoesBackToTheScanPrompt()
+        Kiosk.Reset("is_debug;1")
+        Dim frm As MainFrm = Kiosk.Start()
+        Try
+            Assert.True(frm.Button1.Visible)
+            frm.Button1.PerformClick()
+            Assert.Equal("Welcome Rana Haddad ", frm.info_lbl.Text)
+            frm.cancel_btn.PerformClick()
+            Assert.Equal("Kindly Scan your finger...  ", frm.info_lbl.Text)
+            Assert.False(frm.instructor_panel.Visible)
+        Finally
+            Kiosk.Stop(frm)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ClockTick_ShowsTheTimeAndScrollsThePrompt()
+        Dim frm As New MainFrm
+        frm.info_lbl.Text = "Kindly Scan"
+        Kiosk.Fire(frm, "Timer1_Tick")
+        Assert.Equal("indly ScanK", frm.info_lbl.Text)
+        Assert.InRange(DateTime.ParseExact(frm.dt_lbl.Text, "dd/MM/yyyy HH:mm:ss", Nothing), Now.AddSeconds(-5), Now)
+    End Sub
+
+    ''' <summary>Taps the kiosk's window with xdotool, x pixels right of its clock's corner.</summary>
+    Private Sub Tap(x As Integer, taps As Integer)
+        For i = 1 To taps
+            Process.Start("xdotool", "search --sync --onlyvisible --name ^[0-9]{2}/[0-9]{2}/ mousemove --window %1 " & x & " 20 click 1").WaitForExit(10000)
+            Threading.Thread.Sleep(700)
+        Next
+    End Sub
+
+    <Theory>
+    <InlineData(660, "first_use;0")>
+    <InlineData(20, "first_use;1")>
+    Public Sub ExitCountTaps_OnTheCornerEndTheProgram_OnTheClockAlsoMarkFirstUse(x As Integer, firstUse As String)
+        Kiosk.Reset("exit_count;3", "update_interval;600000")
+        Dim program As Process = Process.Start(New ProcessStartInfo("mono", "LanraZo.exe") With {.UseShellExecute = False, .WorkingDirectory = Kiosk.Root})
+        Try
+            Tap(x, 2)
+            Assert.False(program.HasExited)
+            Tap(x, 1)
+            Assert.True(program.WaitForExit(5000))
+            Assert.Contains(firstUse, File.ReadAllLines(Path.Combine(Kiosk.Settings, "conf.txt")))
+        Finally
+            If Not program.HasExited Then program.Kill()
+        End Try
+    End Sub
 End Class
