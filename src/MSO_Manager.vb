@@ -96,8 +96,8 @@ Public Class MSO_Manager
         Dim memberID As String = memberInfo.MemberID
         Dim finger1 As Byte() = memberInfo.MemberFingerOne
         Dim finger2 As Byte() = memberInfo.MemberFingerTwo
-        ' -99 marks a row not sent to the device because its ID is not numeric. That row
-        ' is still logged as an error and still added to the list.
+        ' -99 marks a member not sent to the device because its ID is not numeric. It is still
+        ' logged as an error, and GetAllUsersFromDatabase still adds its row to the list.
         results = -99
         If IsNumeric(memberID) AndAlso (finger1 IsNot Nothing And finger2 IsNot Nothing) Then
             ' The member ID fills all three identity fields on the device.
@@ -117,7 +117,6 @@ Public Class MSO_Manager
 
     Public Function GetAllUsersFromDatabase() As List(Of Members_Finger_Info)
 
-        Dim results As Integer
         Dim txt As String
         Dim usersList As New List(Of Members_Finger_Info)
         txt = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & MainMDL.GetConf().AccessDB

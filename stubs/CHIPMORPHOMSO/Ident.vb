@@ -27,17 +27,16 @@ Public Class Ident
 
     ''' <summary>Waits for a finger, takes it away and returns 0 with the ID of the user it belongs to.</summary>
     Public Function Match(ByRef user As User) As Integer
-        Dim finger As String = Path.Combine(folder, "finger")
-        Do Until folder.Length > 0 AndAlso File.Exists(finger)
+        Do Until folder.Length > 0 AndAlso File.Exists(Path.Combine(folder, "finger"))
             Threading.Thread.Sleep(100)
-            finger = Path.Combine(folder, "finger")
         Loop
+        Dim finger As String = Path.Combine(folder, "finger")
         Dim template As Byte() = File.ReadAllBytes(finger)
         File.Delete(finger)
         If Not connected Then Return -1
         For Each id As String In EnrolledIDs()
-            If template.SequenceEqual(File.ReadAllBytes(Path.Combine(folder, id & ".1"))) OrElse
-               template.SequenceEqual(File.ReadAllBytes(Path.Combine(folder, id & ".2"))) Then
+            If template.SequenceEqual(File.ReadAllBytes(TemplateFile(id, 1))) OrElse
+               template.SequenceEqual(File.ReadAllBytes(TemplateFile(id, 2))) Then
                 user.ID = id
                 Return 0
             End If
@@ -54,8 +53,8 @@ Public Class Ident
     Public Function RemoveAllUsers() As Integer
         If Not connected Then Return -1
         For Each id As String In EnrolledIDs()
-            File.Delete(Path.Combine(folder, id & ".1"))
-            File.Delete(Path.Combine(folder, id & ".2"))
+            File.Delete(TemplateFile(id, 1))
+            File.Delete(TemplateFile(id, 2))
         Next
         Return 0
     End Function
@@ -72,13 +71,17 @@ Public Class Ident
         ElseIf EnrolledIDs().Length >= Capacity Then
             LastError = "Database full"
             Return -2
-        ElseIf File.Exists(Path.Combine(folder, id & ".1")) Then
+        ElseIf File.Exists(TemplateFile(id, 1)) Then
             LastError = "User already enrolled"
             Return -3
         End If
-        File.WriteAllBytes(Path.Combine(folder, id & ".1"), template1)
-        File.WriteAllBytes(Path.Combine(folder, id & ".2"), template2)
+        File.WriteAllBytes(TemplateFile(id, 1), template1)
+        File.WriteAllBytes(TemplateFile(id, 2), template2)
         Return 0
+    End Function
+
+    Private Function TemplateFile(id As String, number As Integer) As String
+        Return Path.Combine(folder, id & "." & number)
     End Function
 
     Private Function EnrolledIDs() As String()
