@@ -33,7 +33,7 @@ Public Class ClassTests
             Next
             Assert.Equal({"42:Ana Lopez", "45:Dana Saleh", "46:Sami Nasser", "47:Rami Aziz", "43:Omar Khalil", "44:Lina Aziz"}, Listed(frm))
             Assert.Equal("6", frm.count_class_lbl.Text)
-            Assert.Equal({"42", "45", "46", "47", "43", "44"}, Kiosk.Log("Class_Logs.txt").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) l.Split(";"c)(0)))
+            Assert.Equal({"42", "45", "46", "47", "43", "44"}, Kiosk.Log("Class_Logs.txt").Select(Function(l) l.Split(";"c)(0)))
             Assert.Contains("42 : Ana Lopez", Kiosk.Log("tmp.txt"))
         Finally
             frm.Close()

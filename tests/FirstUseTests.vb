@@ -31,7 +31,7 @@ Public Class FirstUseTests
         Kiosk.Stop(frm)
         Assert.Equal({"1000004", "42"}, CType(MainMDL.GetUsersFromMso(), List(Of String)).OrderBy(Function(id) id))
         Assert.Equal("42-2", File.ReadAllText(Path.Combine(Kiosk.Sensor, "42.2")))
-        Assert.Equal({"OK:1000004", "Error-99:", "OK:42"}, Kiosk.Log("Log_" & Now.ToString("dd_MM_yyyy") & ".dat").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries))
+        Assert.Equal({"OK:1000004", "Error-99:", "OK:42"}, Kiosk.Log("Log_" & Now.ToString("dd_MM_yyyy") & ".dat"))
         Assert.Contains("first_use;0", File.ReadAllLines(Path.Combine(Kiosk.Settings, "conf.txt")))
     End Sub
 

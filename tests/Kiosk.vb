@@ -65,9 +65,10 @@ Module Kiosk
         Return condition()
     End Function
 
-    Public Function Log(name As String) As String
+    ''' <summary>The lines of a file in Trace, none when it is missing.</summary>
+    Public Function Log(name As String) As String()
         Dim file_path As String = Path.Combine(Root, "Trace", name)
-        Return If(File.Exists(file_path), File.ReadAllText(file_path), "")
+        Return If(File.Exists(file_path), File.ReadAllLines(file_path), {})
     End Function
 
     ''' <summary>Shows the main window as the start does; its Load starts the sensor thread.</summary>

@@ -68,7 +68,7 @@ Public Class MainFrmTests
         MainMDL.SetMSOUser(New Members_Finger_Info With {.MemberID = "x7", .MemberFingerOne = {5}, .MemberFingerTwo = {6}})
         Assert.Equal({"42"}, MainMDL.GetUsersFromMso())
         Assert.Equal({3, 4}, File.ReadAllBytes(Path.Combine(Kiosk.Sensor, "42.2")))
-        Assert.Equal({"OK:42", "Error-99:"}, Kiosk.Log("Log_" & Now.ToString("dd_MM_yyyy") & ".dat").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries))
+        Assert.Equal({"OK:42", "Error-99:"}, Kiosk.Log("Log_" & Now.ToString("dd_MM_yyyy") & ".dat"))
     End Sub
     <Fact>
     Public Sub DebugButton_ShowsTheTestInstructor_AndCancelGoesBackToTheScanPrompt()
