@@ -49,8 +49,10 @@ Public Class MSO_Manager
 
         Catch ex As Exception
             MainMDL.WriteError(ex.ToString())
+            MSOConnected = False
             Return False
         End Try
+        Return MSOConnected
 
     End Function
 
@@ -169,6 +171,8 @@ Public Class MSO_Manager
                 If usersList.Count > 500 Then
                     If usersList.Count >= GetMaxDatabaseSize() Then
                         MainMDL.WriteLogs("ErrorMAX reached= " & GetMaxDatabaseSize())
+                        DR.Close()
+                        Conn.Close()
                         Exit Function
                     End If
 

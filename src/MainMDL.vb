@@ -89,6 +89,7 @@ Module MainMDL
 
         ' save the value in the registry
         SaveSetting(AppName, SubKey, Key, ValIfEmpty)
+        Tempstr = GetSetting(AppName, SubKey, Key)
 
         ' return the value to the caller
         Return Tempstr
@@ -169,9 +170,9 @@ Module MainMDL
             Dim strReturnString As String = ""
             Dim result = Client.UploadValues(_uri, method, PostData)
             strReturnString = System.Text.Encoding.UTF8.GetString(result)
-            ' The log is deleted only when the reply text contains "1". Otherwise it is kept, so
-            ' those lines are sent again with the next class.
-            If strReturnString.Contains("1") Then
+            ' The log is deleted only when the reply is "1". Otherwise it is kept, so those lines
+            ' are sent again with the next class.
+            If strReturnString.Trim() = "1" Then
                 File.Delete(file_path)
             End If
 
@@ -410,12 +411,13 @@ Module MainMDL
         WebRequest.Method = "HEAD"
 
         Try
-            Dim WebResonse As Net.HttpWebResponse = WebRequest.GetResponse()
-            If (WebResonse.StatusCode = Net.HttpStatusCode.OK) Then
-                Return (True)
-            Else
-                Return (False)
-            End If
+            Using WebResonse As Net.HttpWebResponse = WebRequest.GetResponse()
+                If (WebResonse.StatusCode = Net.HttpStatusCode.OK) Then
+                    Return (True)
+                Else
+                    Return (False)
+                End If
+            End Using
 
         Catch ex As Exception
             Return (False)
@@ -521,11 +523,10 @@ ReadResults:
 
                         If _instructor Is Nothing Then
                             Dim newInstructor As New Instructors
-                            ' instructor_name must contain at least two space-separated words. A
-                            ' single word throws, the outer Catch handles it, and the result is
-                            ' False. Words after the second are dropped.
+                            ' The first word is the first name and the second the last name. A
+                            ' single word leaves no last name; words after the second are dropped.
                             newInstructor.FirstName = classDef.instructor_name.Split()(0)
-                            newInstructor.LastName = classDef.instructor_name.Split()(1)
+                            newInstructor.LastName = classDef.instructor_name.Split().ElementAtOrDefault(1)
                             newInstructor.InstructID = instructorId
                             _class.ClassID = classDef.class_def_id
                             _class.ClassName = classDef.class_def_name
@@ -539,7 +540,10 @@ ReadResults:
                             _class.ClassID = classDef.class_def_id
                             _class.ClassName = classDef.class_def_name
                             _class.ClassActivityName = classDef.activity_name
-                            instructorClasses.Add(_class)
+                            ' A class already listed by an earlier load is not added again.
+                            If Not instructorClasses.Exists(Function(c) c.ClassID = _class.ClassID) Then
+                                instructorClasses.Add(_class)
+                            End If
                             _instructor.ClassesList = instructorClasses
                         End If
 

@@ -40,7 +40,7 @@ Public Class ApiTests
     End Sub
 
     <Fact>
-    Public Sub ClassEnd_PostsTheAttendanceWithOpenAndCloseTimes_AndKeepsTheLogUnlessTheReplyHolds1()
+    Public Sub ClassEnd_PostsTheAttendanceWithOpenAndCloseTimes_AndKeepsTheLogUnlessTheReplyIs1()
         Dim classLog As String = Path.Combine(Kiosk.Root, "Trace", "Class_Logs.txt")
         MainMDL.WriteMembersLogs("42", "2026-12-15 10:05:00", Enumerates.LogType.ATTENDANCE)
         Kiosk.Fire(New MainFrm, "SendCloseClassInformation", "7", "2026-12-15 10:00:00", "2026-12-15 11:00:00")
@@ -49,7 +49,7 @@ Public Class ApiTests
                      File.ReadAllText(Path.Combine(data, "activities.txt")))
         Assert.False(File.Exists(classLog))
 
-        File.WriteAllText(Path.Combine(data, "Refused"), "0")
+        File.WriteAllText(Path.Combine(data, "Refused"), "Error 1: token refused")
         File.AppendAllText(Path.Combine(Kiosk.Settings, "conf.txt"), "insert_activities_api;" & MainMDL.GetConf().ApiServer & "club/Refused" & vbLf)
         MainMDL.WriteMembersLogs("43", "2026-12-15 12:05:00", Enumerates.LogType.ATTENDANCE)
         MainMDL.EndClass(8, "2026-12-15 12:00:00", "2026-12-15 13:00:00")

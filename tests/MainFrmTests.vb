@@ -2,7 +2,11 @@ Public Class MainFrmTests
     <Fact>
     Public Sub Start_Offline_LoadsTheCachedClassesAndMembers()
         Kiosk.Reset()
+        Dim classes As String = Path.Combine(Kiosk.Settings, "api_class.txt")
+        File.WriteAllText(classes, File.ReadAllText(classes).Replace("[", "[{""class_def_id"":""5"",""class_def_name"":""Box"",""instructor_id"":""1000006"",""instructor_name"":""Karim""},"))
         Assert.True(Kiosk.LoadData())
+        Assert.True(Kiosk.LoadData())
+        Assert.Equal("Karim", MainMDL.InstructorsDict("1000006").FirstName)
         Dim rana As Instructors = MainMDL.InstructorsDict("1000004")
         Assert.Equal({"Rana", "Haddad"}, {rana.FirstName, rana.LastName})
         Assert.Equal({"7", "8", "9"}, rana.ClassesList.Select(Function(c) c.ClassID))
@@ -63,6 +67,7 @@ Public Class MainFrmTests
     <Fact>
     Public Sub SetMSOUser_EnrolsOneMembersTwoTemplates()
         Kiosk.Reset()
+        Assert.True(New MSO_Manager().ConnectMSO())
         MainMDL.ConnectMSO()
         MainMDL.SetMSOUser(New Members_Finger_Info With {.MemberID = "42", .MemberFingerOne = {1, 2}, .MemberFingerTwo = {3, 4}})
         MainMDL.SetMSOUser(New Members_Finger_Info With {.MemberID = "x7", .MemberFingerOne = {5}, .MemberFingerTwo = {6}})
