@@ -11,6 +11,8 @@ Public Class MSO_Manager
     Public Function Start_MSO() As Threading.Thread
         ' A thread can be started only once, so this guard keeps a second call from throwing.
         If matchThread.ThreadState = Threading.ThreadState.Unstarted = True Then
+            ' A background thread, so it does not keep the process alive once the main form closes.
+            matchThread.IsBackground = True
             matchThread.Start()
         End If
     End Function

@@ -12,8 +12,8 @@ Public Class MainFrm
     Private _currentCount As Integer = 0
     Private WithEvents MemberValidityTimer As New System.Windows.Forms.Timer
     ''' <summary>
-    ''' Background loop started at the end of form load; it polls Instructor_ID and handles scans
-    ''' without blocking the UI thread.
+    ''' Background loop started at the end of form load; it polls Instructor_ID and hands each scan
+    ''' to the UI thread.
     ''' </summary>
     Dim MainThread As Thread = New Thread(Sub() HandleEvents())
     Dim latest_time_updated As DateTime = Nothing
@@ -39,11 +39,10 @@ Public Class MainFrm
             Application.DoEvents()
 
             If Instructor_ID.Trim.Length > 0 Then
-                ' The ID is copied and cleared before handling, so one scan is processed only once
-                ' even while InstructorDetected sleeps.
-                Dim tmp_instructor_id As String = Instructor_ID
-                Instructor_ID = ""
-                InstructorDetected(tmp_instructor_id)
+                ' The ID is taken and cleared in one step, so one scan is processed only once
+                ' even while InstructorDetected sleeps, and a scan written meanwhile is kept.
+                Dim tmp_instructor_id As String = Interlocked.Exchange(Instructor_ID, "")
+                Me.Invoke(Sub() InstructorDetected(tmp_instructor_id))
             End If
 
             Thread.Sleep(250)
@@ -197,6 +196,8 @@ Public Class MainFrm
             resetTimer.Interval = conf.UPDATE_INTERVAL
             textMarquee.Interval = 1000
             InstructorFormActivated = True
+            ' A background thread, so it does not keep the process alive once this form closes.
+            MainThread.IsBackground = True
             MainThread.Start()
             If firstUse Then
                 ' Keeps the "Done" message on screen for two seconds before the first-use panel is
@@ -227,7 +228,7 @@ Public Class MainFrm
     Public Sub InstructorDetected(instrucID As String)
 
         If Not IsMSOConnected() Then
-            If instrucID = -1 Then
+            If instrucID = "-1" Then
                 info_lbl.Text = "Error in detecting finger"
                 Return
             End If

@@ -25,11 +25,10 @@ Public Class MembersFrm
             Application.DoEvents()
             If MainMDL.Member_ID.Trim.Length > 0 Then
                 Application.DoEvents()
-                ' Copy the ID, then clear the shared field before handling it, so each scan is
-                ' processed once and the next scan can be written meanwhile.
-                Dim tmpID As String = MainMDL.Member_ID
-                MainMDL.Member_ID = ""
-                MembersDetected(tmpID, "")
+                ' Take the ID and clear the shared field in one step before handling it on the UI
+                ' thread, so each scan is processed once and the next scan can be written meanwhile.
+                Dim tmpID As String = Interlocked.Exchange(MainMDL.Member_ID, "")
+                Me.Invoke(Sub() MembersDetected(tmpID, ""))
             End If
             Thread.Sleep(350)
         Loop
@@ -207,7 +206,7 @@ Public Class MembersFrm
     ''' </summary>
     Public Sub MembersDetected(ByVal _memberID As String, Optional ByVal memberName As String = "")
         If Not MainMDL.IsMSOConnected() Then
-            If _memberID = -1 Or (_memberID.ToString.Length = 0) Then
+            If _memberID = "-1" Or (_memberID.ToString.Length = 0) Then
                 members_info_lbl.Text = "Error in detecting finger"
                 Exit Sub
             End If
@@ -252,7 +251,7 @@ Public Class MembersFrm
                 If File.Exists(membersDirectory + _memberID + ".txt") Then
                     Dim lines As New List(Of String)
                     lines = File.ReadAllLines((membersDirectory + _memberID + ".txt")).ToList()
-                    If lines.First().Trim.Length > 0 Then
+                    If lines.Count > 0 AndAlso lines.First().Trim.Length > 0 Then
                         Dim classes = lines.First().Split(";")
                         If classes.Contains(ClassID) Then
                             WriteToTmpFile(id, fname, lname)
@@ -344,10 +343,12 @@ Public Class MembersFrm
     End Sub
 
     Private Sub Confirm_btn_Click(sender As Object, e As EventArgs) Handles Confirm_btn.Click
+        ' The chosen name is kept before the loop, because LoadCMBX changes the combo's text.
+        Dim chosenName As String = members_cmbx.Text
         For Each row In MainMDL.MembersDict.Values
             Dim fullname = row.MemberFName + " " + row.MemberLName
             ' Compares case-insensitively. Members sharing a full name are each checked in.
-            If fullname.ToLower = members_cmbx.Text.ToLower Then
+            If fullname.ToLower = chosenName.ToLower Then
                 MembersDetected(row.MemberID, members_cmbx.Text)
                 manual_panel.Visible = False
                 auto_panel.Visible = True
@@ -382,14 +383,13 @@ Public Class MembersFrm
         manual_panel.Visible = True
     End Sub
 
-    Private Sub TextBox1_KeyPress(sender As Object, e As KeyPressEventArgs) Handles TextBox1.KeyPress
+    Private Sub TextBox1_KeyUp(sender As Object, e As KeyEventArgs) Handles TextBox1.KeyUp
         ' Enter closes the on-screen keyboard.
-        If e.KeyChar = Chr(13) Then
+        If e.KeyCode = Keys.Enter Then
             KillProcess(osk)
         End If
 
-        ' KeyPress fires before the key is added to Text, so the filter uses the text without the
-        ' latest character.
+        ' KeyUp fires after the key is added to Text, so the filter uses the text as typed.
         Dim autoSuggestionList As List(Of String) = GetCommon(membersNameList, TextBox1.Text)
         members_cmbx.DataSource = autoSuggestionList
         members_cmbx.Refresh()

@@ -51,17 +51,18 @@ Public Class UpdatingFrm
                     Dim APIServer As String = IsMemberValidAPIServer
                     Try
                         Dim response As Byte() = myClient.UploadValues(APIServer, method, namevaluecoll)
+                        myClient.Dispose()
                         ReplyJsonString = System.Text.Encoding.UTF8.GetString(response)
                         Dim result = JsonConvert.DeserializeObject(Of ClassValidReplyList)(ReplyJsonString)
-                        If result.class_valid IsNot Nothing Then
-                            MsgBox("ok")
+                        ' An empty reply or one without class_valid is still written below.
+                        If result IsNot Nothing AndAlso result.class_valid IsNot Nothing Then
+                            For Each Var In result.class_valid
+                                Var = Nothing
+                                If Var IsNot Nothing Then
+                                    MsgBox("ook")
+                                End If
+                            Next
                         End If
-                        For Each Var In result.class_valid
-                            Var = Nothing
-                            If Var IsNot Nothing Then
-                                MsgBox("ook")
-                            End If
-                        Next
 
 
                         ' The result path is the configured path plus the member ID, so

@@ -32,6 +32,9 @@ Public Class ClassTests
                 Assert.Equal({expected(1), expected(2)}, {frm.validity_info.Text, frm.isvalid_lbl.BackColor.Name})
             Next
             Assert.Equal({"42:Ana Lopez", "45:Dana Saleh", "46:Sami Nasser", "47:Rami Aziz", "43:Omar Khalil", "44:Lina Aziz"}, Listed(frm))
+            ' An empty class file leaves the result as it was.
+            IO.File.WriteAllText(Path.Combine(Kiosk.Settings, "members", "47.txt"), "")
+            frm.MembersDetected("47")
             Assert.Equal("6", frm.count_class_lbl.Text)
             Assert.Equal({"42", "45", "46", "47", "43", "44"}, Kiosk.Log("Class_Logs.txt").Select(Function(l) l.Split(";"c)(0)))
             Assert.Contains("42 : Ana Lopez", Kiosk.Log("tmp.txt"))
@@ -46,12 +49,15 @@ Public Class ClassTests
         Try
             Kiosk.Fire(frm, "Label3_Click_1")
             Assert.True(frm.manual_panel.Visible)
-            frm.TextBox1.Text = "lop"
-            Kiosk.Fire(frm, "TextBox1_KeyPress", frm.TextBox1, New KeyPressEventArgs("e"c))
-            Assert.Equal({"Ana Lopez"}, frm.members_cmbx.DataSource)
+            ' Typed on the keyboard: "na " matches Lina Aziz and Dana Saleh, "na s" Dana alone.
+            frm.Activate()
+            frm.TextBox1.Focus()
+            Process.Start("xdotool", "type --delay 150 ""na s""").WaitForExit(10000)
+            Assert.True(Kiosk.WaitFor(Function() frm.TextBox1.Text = "na s", 5))
+            Assert.Equal({"Dana Saleh"}, frm.members_cmbx.DataSource)
             Kiosk.Fire(frm, "Confirm_btn_Click")
             Assert.True(frm.auto_panel.Visible)
-            Assert.Equal({"Welcome!", "42:Ana Lopez"}, {frm.validity_info.Text, Listed(frm).Single()})
+            Assert.Equal({"Welcome!", "45:Dana Saleh"}, {frm.validity_info.Text, Listed(frm).Single()})
         Finally
             frm.Close()
         End Try
@@ -105,11 +111,15 @@ Public Class ClassTests
     Public Sub SecondClass_TakesEveryScan()
         OpenClass("9").Close()
         Dim frm As MembersFrm = OpenClass("7")
+        Dim ui As Integer = Threading.Thread.CurrentThread.ManagedThreadId
+        Dim offThread As Boolean = False
+        AddHandler frm.validity_info.TextChanged, Sub() offThread = offThread Or Threading.Thread.CurrentThread.ManagedThreadId <> ui
         Try
             For Each id In {"42", "45", "46", "47"}
                 MainMDL.Member_ID = id
                 Assert.True(Kiosk.WaitFor(Function() Listed(frm).Any(Function(item) item.StartsWith(id & ":")), 3))
             Next
+            Assert.False(offThread)
         Finally
             frm.Close()
         End Try

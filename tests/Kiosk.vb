@@ -57,9 +57,11 @@ Module Kiosk
         File.WriteAllText(Path.Combine(Sensor, "finger"), template)
     End Sub
 
+    ''' <summary>Waits for condition while the forms handle their messages, as the program's loop does.</summary>
     Public Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 10) As Boolean
         Dim until As DateTime = Now.AddSeconds(seconds)
         Do Until condition() OrElse Now > until
+            Application.DoEvents()
             Threading.Thread.Sleep(100)
         Loop
         Return condition()

@@ -20,11 +20,14 @@ Public Class MainFrmTests
         Kiosk.Enrol("1000004")
         Dim frm As MainFrm = Kiosk.Start()
         Dim texts As New List(Of String)
-        AddHandler frm.info_lbl.TextChanged, Sub() texts.Add(frm.info_lbl.Text)
+        Dim ui As Integer = Threading.Thread.CurrentThread.ManagedThreadId
+        ' A text set off the UI thread is marked; the clock's scrolling of the text is left out.
+        AddHandler frm.info_lbl.TextChanged, Sub() texts.Add(If(Threading.Thread.CurrentThread.ManagedThreadId = ui, "", "off the UI thread: ") & frm.info_lbl.Text)
+        Dim expected As String() = {"Finger Not Detected !!! ", "Instructor Not Found", "Kindly Scan your finger...  "}
         Try
             Kiosk.Place("nobody")
-            Assert.True(Kiosk.WaitFor(Function() texts.Contains("Kindly Scan your finger...  ")))
-            Assert.Equal({"Finger Not Detected !!! ", "Instructor Not Found", "Kindly Scan your finger...  "}, texts)
+            Assert.True(Kiosk.WaitFor(Function() texts.Any(Function(t) t.EndsWith(expected(2)))))
+            Assert.Equal(expected, texts.Where(Function(t) expected.Contains(t) OrElse t.StartsWith("off")))
             Assert.False(frm.instructor_panel.Visible)
 
             Kiosk.Place("1000004-2")
@@ -122,6 +125,23 @@ Public Class MainFrmTests
             Assert.Contains(firstUse, File.ReadAllLines(Path.Combine(Kiosk.Settings, "conf.txt")))
         Finally
             If Not program.HasExited Then program.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheWindow_EndsTheProgram()
+        Kiosk.Reset()
+        ' A window manager closes the kiosk's window on Alt+F4, as a user would.
+        Dim manager As Process = Process.Start("matchbox-window-manager", "-use_titlebar no")
+        Dim program As Process = Process.Start(New ProcessStartInfo("mono", "LanraZo.exe") With {.UseShellExecute = False, .WorkingDirectory = Kiosk.Root})
+        Try
+            Process.Start("xdotool", "search --sync --onlyvisible --name ^[0-9]{2}/[0-9]{2}/").WaitForExit(20000)
+            Threading.Thread.Sleep(1000)
+            Process.Start("xdotool", "key alt+F4").WaitForExit(10000)
+            Assert.True(program.WaitForExit(5000))
+        Finally
+            If Not program.HasExited Then program.Kill()
+            manager.Kill()
         End Try
     End Sub
 End Class
