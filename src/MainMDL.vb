@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.IO.Ports
 Imports System.Data.OleDb
-Imports CHIP.MORPHO.MSO
+Imports CHIPMORPHOMSO
 Module MainMDL
     ''' <summary>
     ''' These dictionaries are module-wide and persist across loads. Existing keys are kept and only
