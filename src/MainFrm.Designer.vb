@@ -24,7 +24,7 @@ Partial Class MainFrm
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(MainFrm))
         Me.Panel1 = New System.Windows.Forms.Panel()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.debug_btn = New System.Windows.Forms.Button()
         Me.dt_lbl = New System.Windows.Forms.Label()
         Me.exit_lbl = New System.Windows.Forms.Label()
         Me.info_lbl = New System.Windows.Forms.Label()
@@ -32,18 +32,18 @@ Partial Class MainFrm
         Me.cancel_btn = New System.Windows.Forms.Button()
         Me.open_class_btn = New System.Windows.Forms.Button()
         Me.classes_list = New System.Windows.Forms.ComboBox()
-        Me.Panel2 = New System.Windows.Forms.Panel()
+        Me.update_panel = New System.Windows.Forms.Panel()
         Me.update_label = New System.Windows.Forms.Label()
         Me.Panel1.SuspendLayout()
         Me.instructor_panel.SuspendLayout()
-        Me.Panel2.SuspendLayout()
+        Me.update_panel.SuspendLayout()
         Me.SuspendLayout()
         '
         'Panel1
         '
         Me.Panel1.BackColor = System.Drawing.Color.Transparent
         Me.Panel1.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.Panel1.Controls.Add(Me.Button1)
+        Me.Panel1.Controls.Add(Me.debug_btn)
         Me.Panel1.Controls.Add(Me.dt_lbl)
         Me.Panel1.Controls.Add(Me.exit_lbl)
         Me.Panel1.Controls.Add(Me.info_lbl)
@@ -54,14 +54,14 @@ Partial Class MainFrm
         Me.Panel1.Size = New System.Drawing.Size(600, 82)
         Me.Panel1.TabIndex = 0
         '
-        'Button1
+        'debug_btn
         '
-        Me.Button1.Location = New System.Drawing.Point(388, 37)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(199, 23)
-        Me.Button1.TabIndex = 3
-        Me.Button1.Text = "Instructor Detected"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.debug_btn.Location = New System.Drawing.Point(388, 37)
+        Me.debug_btn.Name = "debug_btn"
+        Me.debug_btn.Size = New System.Drawing.Size(199, 23)
+        Me.debug_btn.TabIndex = 3
+        Me.debug_btn.Text = "Instructor Detected"
+        Me.debug_btn.UseVisualStyleBackColor = True
         '
         'dt_lbl
         '
@@ -155,15 +155,15 @@ Partial Class MainFrm
         Me.classes_list.Size = New System.Drawing.Size(600, 63)
         Me.classes_list.TabIndex = 0
         '
-        'Panel2
+        'update_panel
         '
-        Me.Panel2.BackColor = System.Drawing.Color.Transparent
-        Me.Panel2.Controls.Add(Me.update_label)
-        Me.Panel2.Location = New System.Drawing.Point(200, 133)
-        Me.Panel2.Name = "Panel2"
-        Me.Panel2.Size = New System.Drawing.Size(200, 100)
-        Me.Panel2.TabIndex = 4
-        Me.Panel2.Visible = False
+        Me.update_panel.BackColor = System.Drawing.Color.Transparent
+        Me.update_panel.Controls.Add(Me.update_label)
+        Me.update_panel.Location = New System.Drawing.Point(200, 133)
+        Me.update_panel.Name = "update_panel"
+        Me.update_panel.Size = New System.Drawing.Size(200, 100)
+        Me.update_panel.TabIndex = 4
+        Me.update_panel.Visible = False
         '
         'update_label
         '
@@ -184,7 +184,7 @@ Partial Class MainFrm
         Me.BackgroundImage = CType(resources.GetObject("$this.BackgroundImage"), System.Drawing.Image)
         Me.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
         Me.ClientSize = New System.Drawing.Size(600, 366)
-        Me.Controls.Add(Me.Panel2)
+        Me.Controls.Add(Me.update_panel)
         Me.Controls.Add(Me.instructor_panel)
         Me.Controls.Add(Me.Panel1)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
@@ -195,7 +195,7 @@ Partial Class MainFrm
         Me.Panel1.ResumeLayout(False)
         Me.Panel1.PerformLayout()
         Me.instructor_panel.ResumeLayout(False)
-        Me.Panel2.ResumeLayout(False)
+        Me.update_panel.ResumeLayout(False)
         Me.ResumeLayout(False)
 
     End Sub
@@ -208,7 +208,7 @@ Partial Class MainFrm
     Friend WithEvents open_class_btn As Button
     Friend WithEvents classes_list As ComboBox
     Friend WithEvents cancel_btn As Button
-    Friend WithEvents Panel2 As Panel
+    Friend WithEvents update_panel As Panel
     Friend WithEvents update_label As Label
-    Friend WithEvents Button1 As Button
+    Friend WithEvents debug_btn As Button
 End Class

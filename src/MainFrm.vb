@@ -55,7 +55,7 @@ Public Class MainFrm
     Private Sub PopulateInstructors()
     End Sub
 
-    Private Sub Label1_Click(sender As Object, e As EventArgs) Handles exit_lbl.Click
+    Private Sub exit_lbl_Click(sender As Object, e As EventArgs) Handles exit_lbl.Click
         ' The count is cleared on every resetTimer tick, so exiting needs exit_count taps within
         ' one UPDATE_INTERVAL.
         _currentCount += 1
@@ -107,9 +107,9 @@ Public Class MainFrm
     End Sub
 
     Private Sub FirstUseDisplay()
-        Panel2.Visible = True
-        Panel2.BringToFront()
-        Panel2.Dock = DockStyle.Fill
+        update_panel.Visible = True
+        update_panel.BringToFront()
+        update_panel.Dock = DockStyle.Fill
         classes_list.Visible = False
         info_lbl.Visible = False
         cancel_btn.Visible = False
@@ -117,7 +117,7 @@ Public Class MainFrm
     End Sub
 
     Private Sub EndFirstUseDisplay()
-        Panel2.Visible = False
+        update_panel.Visible = False
         classes_list.Visible = True
         info_lbl.Visible = True
         cancel_btn.Visible = True
@@ -171,7 +171,6 @@ Public Class MainFrm
 
         End If
 
-        Dim membersList As New List(Of Members_Finger_Info)
         PopulateInstructors()
 
         If conf Is Nothing Then
@@ -206,7 +205,7 @@ Public Class MainFrm
                 EndFirstUseDisplay()
                 SetFirstUseToFalse()
             End If
-            Button1.Visible = configuration.isDebug
+            debug_btn.Visible = configuration.isDebug
         End If
 
     End Sub
@@ -216,7 +215,7 @@ Public Class MainFrm
         _currentCount = 0
     End Sub
 
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles textMarquee.Tick
+    Private Sub textMarquee_Tick(sender As Object, e As EventArgs) Handles textMarquee.Tick
         dt_lbl.Text = Now.ToString("dd/MM/yyyy HH:mm:ss")
         ' Moves the first character to the end once per second. For example, "abc" becomes "bca".
         ' The trailing spaces in the prompt leave a gap between repeats.
@@ -259,22 +258,22 @@ Public Class MainFrm
         Else
             info_lbl.Text = "Welcome " & ins.FirstName & " " & ins.LastName & " "
 
-            Dim L As List(Of String) = New List(Of String)
+            Dim classItems As List(Of String) = New List(Of String)
             Dim classesNames As New List(Of String)
             ' Keeps only the first class for each class name, with that class's ID. For example,
             ' (1 Yoga), (2 Yoga), (3 Spin) gives "1: Yoga" and "3: Spin".
             For Each clas In ins.ClassesList
                 If classesNames.Count = 0 Then
-                    L.Add(clas.ClassID & ": " & clas.ClassName)
+                    classItems.Add(clas.ClassID & ": " & clas.ClassName)
                 Else
                     If classesNames.IndexOf(clas.ClassName) = -1 Then
-                        L.Add(clas.ClassID & ": " & clas.ClassName)
+                        classItems.Add(clas.ClassID & ": " & clas.ClassName)
                     End If
                 End If
                 classesNames.Add(clas.ClassName)
             Next
 
-            classes_list.DataSource = L
+            classes_list.DataSource = classItems
             classes_list.SelectedIndex = 0
             instructor_panel.Visible = True
         End If
@@ -300,23 +299,23 @@ Public Class MainFrm
         InstructorFormActivated = False
         MembersFormActivated = True
 
-        Dim Members As MembersFrm = New MembersFrm
+        Dim membersForm As MembersFrm = New MembersFrm
         ' Takes the text before the first colon, which is the ClassID from the "ID: Name" entries
         ' built in InstructorDetected.
-        Members.ClassID = classes_list.Text.Split(":"c)(0)
+        membersForm.ClassID = classes_list.Text.Split(":"c)(0)
         ' ShowDialog blocks until MembersFrm closes, so the flags above stay switched for the
         ' whole check-in.
-        Members.ShowDialog()
+        membersForm.ShowDialog()
 
         InstructorFormActivated = True
         MembersFormActivated = False
 
-        ForceClosed = Members.ForceClosed
+        ForceClosed = membersForm.ForceClosed
         ' Hides the instructor panel and restores the scan prompt.
         cancel_btn.PerformClick()
 
         ClassCloseDate = Now.ToString("yyyy-MM-dd HH:mm:ss")
-        SendCloseClassInformation(Members.ClassID, ClassOpenDate, ClassCloseDate)
+        SendCloseClassInformation(membersForm.ClassID, ClassOpenDate, ClassCloseDate)
 
     End Sub
 
@@ -331,7 +330,7 @@ Public Class MainFrm
 
     End Sub
 
-    Private Sub debug_btn_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub debug_btn_Click(sender As Object, e As EventArgs) Handles debug_btn.Click
         InstructorDetected("1000004")
     End Sub
 

@@ -83,8 +83,8 @@ Public Class MainFrmTests
         Kiosk.Reset("is_debug;1")
         Dim frm As MainFrm = Kiosk.Start()
         Try
-            Assert.True(frm.Button1.Visible)
-            frm.Button1.PerformClick()
+            Assert.True(frm.debug_btn.Visible)
+            frm.debug_btn.PerformClick()
             Assert.Equal("Welcome Rana Haddad ", frm.info_lbl.Text)
             frm.cancel_btn.PerformClick()
             Assert.Equal("Kindly Scan your finger...  ", frm.info_lbl.Text)
@@ -98,7 +98,7 @@ Public Class MainFrmTests
     Public Sub ClockTick_ShowsTheTimeAndScrollsThePrompt()
         Dim frm As New MainFrm
         frm.info_lbl.Text = "Kindly Scan"
-        Kiosk.Fire(frm, "Timer1_Tick")
+        Kiosk.Fire(frm, "textMarquee_Tick")
         Assert.Equal("indly ScanK", frm.info_lbl.Text)
         Assert.InRange(DateTime.ParseExact(frm.dt_lbl.Text, "dd/MM/yyyy HH:mm:ss", Nothing), Now.AddSeconds(-5), Now)
     End Sub
