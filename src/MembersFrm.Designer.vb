@@ -33,22 +33,22 @@ Partial Class MembersFrm
         Me.validity_info = New System.Windows.Forms.Label()
         Me.Label6 = New System.Windows.Forms.Label()
         Me.isvalid_lbl = New System.Windows.Forms.Label()
-        Me.Label3 = New System.Windows.Forms.Label()
+        Me.manual_lbl = New System.Windows.Forms.Label()
         Me.member_fullname = New System.Windows.Forms.Label()
         Me.member_id = New System.Windows.Forms.Label()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.Label1 = New System.Windows.Forms.Label()
-        Me.PictureBox1 = New System.Windows.Forms.PictureBox()
+        Me.member_picture = New System.Windows.Forms.PictureBox()
         Me.manual_panel = New System.Windows.Forms.Panel()
-        Me.Label4 = New System.Windows.Forms.Label()
+        Me.auto_lbl = New System.Windows.Forms.Label()
         Me.Confirm_btn = New System.Windows.Forms.Button()
         Me.members_cmbx = New System.Windows.Forms.ComboBox()
-        Me.TextBox1 = New System.Windows.Forms.TextBox()
+        Me.name_txt = New System.Windows.Forms.TextBox()
         Me.Label5 = New System.Windows.Forms.Label()
         Me.Panel1.SuspendLayout()
         Me.Panel2.SuspendLayout()
         Me.auto_panel.SuspendLayout()
-        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.member_picture, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.manual_panel.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -126,12 +126,12 @@ Partial Class MembersFrm
         Me.auto_panel.Controls.Add(Me.validity_info)
         Me.auto_panel.Controls.Add(Me.Label6)
         Me.auto_panel.Controls.Add(Me.isvalid_lbl)
-        Me.auto_panel.Controls.Add(Me.Label3)
+        Me.auto_panel.Controls.Add(Me.manual_lbl)
         Me.auto_panel.Controls.Add(Me.member_fullname)
         Me.auto_panel.Controls.Add(Me.member_id)
         Me.auto_panel.Controls.Add(Me.Label2)
         Me.auto_panel.Controls.Add(Me.Label1)
-        Me.auto_panel.Controls.Add(Me.PictureBox1)
+        Me.auto_panel.Controls.Add(Me.member_picture)
         Me.auto_panel.Dock = System.Windows.Forms.DockStyle.Fill
         Me.auto_panel.ForeColor = System.Drawing.Color.Black
         Me.auto_panel.Location = New System.Drawing.Point(0, 0)
@@ -185,18 +185,18 @@ Partial Class MembersFrm
         Me.isvalid_lbl.Size = New System.Drawing.Size(86, 348)
         Me.isvalid_lbl.TabIndex = 8
         '
-        'Label3
+        'manual_lbl
         '
-        Me.Label3.AutoSize = True
-        Me.Label3.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.Label3.Font = New System.Drawing.Font("Calibri", 21.75!, System.Drawing.FontStyle.Italic, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label3.ForeColor = System.Drawing.Color.RoyalBlue
-        Me.Label3.Location = New System.Drawing.Point(223, 228)
-        Me.Label3.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
-        Me.Label3.Name = "Label3"
-        Me.Label3.Size = New System.Drawing.Size(453, 38)
-        Me.Label3.TabIndex = 6
-        Me.Label3.Text = "Not found? Try manual input instead"
+        Me.manual_lbl.AutoSize = True
+        Me.manual_lbl.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.manual_lbl.Font = New System.Drawing.Font("Calibri", 21.75!, System.Drawing.FontStyle.Italic, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.manual_lbl.ForeColor = System.Drawing.Color.RoyalBlue
+        Me.manual_lbl.Location = New System.Drawing.Point(223, 228)
+        Me.manual_lbl.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
+        Me.manual_lbl.Name = "manual_lbl"
+        Me.manual_lbl.Size = New System.Drawing.Size(453, 38)
+        Me.manual_lbl.TabIndex = 6
+        Me.manual_lbl.Text = "Not found? Try manual input instead"
         '
         'member_fullname
         '
@@ -246,24 +246,24 @@ Partial Class MembersFrm
         Me.Label1.TabIndex = 1
         Me.Label1.Text = "Member ID:"
         '
-        'PictureBox1
+        'member_picture
         '
-        Me.PictureBox1.Location = New System.Drawing.Point(8, 32)
-        Me.PictureBox1.Margin = New System.Windows.Forms.Padding(2)
-        Me.PictureBox1.Name = "PictureBox1"
-        Me.PictureBox1.Size = New System.Drawing.Size(211, 216)
-        Me.PictureBox1.TabIndex = 0
-        Me.PictureBox1.TabStop = False
+        Me.member_picture.Location = New System.Drawing.Point(8, 32)
+        Me.member_picture.Margin = New System.Windows.Forms.Padding(2)
+        Me.member_picture.Name = "member_picture"
+        Me.member_picture.Size = New System.Drawing.Size(211, 216)
+        Me.member_picture.TabIndex = 0
+        Me.member_picture.TabStop = False
         '
         'manual_panel
         '
         Me.manual_panel.BackColor = System.Drawing.Color.Transparent
         Me.manual_panel.BackgroundImage = CType(resources.GetObject("manual_panel.BackgroundImage"), System.Drawing.Image)
         Me.manual_panel.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
-        Me.manual_panel.Controls.Add(Me.Label4)
+        Me.manual_panel.Controls.Add(Me.auto_lbl)
         Me.manual_panel.Controls.Add(Me.Confirm_btn)
         Me.manual_panel.Controls.Add(Me.members_cmbx)
-        Me.manual_panel.Controls.Add(Me.TextBox1)
+        Me.manual_panel.Controls.Add(Me.name_txt)
         Me.manual_panel.Dock = System.Windows.Forms.DockStyle.Fill
         Me.manual_panel.Font = New System.Drawing.Font("Microsoft Sans Serif", 21.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.manual_panel.ForeColor = System.Drawing.Color.RoyalBlue
@@ -273,18 +273,18 @@ Partial Class MembersFrm
         Me.manual_panel.Size = New System.Drawing.Size(995, 352)
         Me.manual_panel.TabIndex = 12
         '
-        'Label4
+        'auto_lbl
         '
-        Me.Label4.AutoSize = True
-        Me.Label4.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.Label4.Font = New System.Drawing.Font("Calibri", 24.0!, System.Drawing.FontStyle.Italic, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label4.ForeColor = System.Drawing.Color.RoyalBlue
-        Me.Label4.Location = New System.Drawing.Point(380, 227)
-        Me.Label4.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
-        Me.Label4.Name = "Label4"
-        Me.Label4.Size = New System.Drawing.Size(298, 41)
-        Me.Label4.TabIndex = 8
-        Me.Label4.Text = "Go Back to Automatic"
+        Me.auto_lbl.AutoSize = True
+        Me.auto_lbl.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.auto_lbl.Font = New System.Drawing.Font("Calibri", 24.0!, System.Drawing.FontStyle.Italic, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.auto_lbl.ForeColor = System.Drawing.Color.RoyalBlue
+        Me.auto_lbl.Location = New System.Drawing.Point(380, 227)
+        Me.auto_lbl.Margin = New System.Windows.Forms.Padding(2, 0, 2, 0)
+        Me.auto_lbl.Name = "auto_lbl"
+        Me.auto_lbl.Size = New System.Drawing.Size(298, 41)
+        Me.auto_lbl.TabIndex = 8
+        Me.auto_lbl.Text = "Go Back to Automatic"
         '
         'Confirm_btn
         '
@@ -312,15 +312,15 @@ Partial Class MembersFrm
         Me.members_cmbx.Size = New System.Drawing.Size(502, 50)
         Me.members_cmbx.TabIndex = 1
         '
-        'TextBox1
+        'name_txt
         '
-        Me.TextBox1.Font = New System.Drawing.Font("Calibri", 26.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.TextBox1.ForeColor = System.Drawing.Color.ForestGreen
-        Me.TextBox1.Location = New System.Drawing.Point(271, 61)
-        Me.TextBox1.Margin = New System.Windows.Forms.Padding(2)
-        Me.TextBox1.Name = "TextBox1"
-        Me.TextBox1.Size = New System.Drawing.Size(503, 50)
-        Me.TextBox1.TabIndex = 0
+        Me.name_txt.Font = New System.Drawing.Font("Calibri", 26.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.name_txt.ForeColor = System.Drawing.Color.ForestGreen
+        Me.name_txt.Location = New System.Drawing.Point(271, 61)
+        Me.name_txt.Margin = New System.Windows.Forms.Padding(2)
+        Me.name_txt.Name = "name_txt"
+        Me.name_txt.Size = New System.Drawing.Size(503, 50)
+        Me.name_txt.TabIndex = 0
         '
         'Label5
         '
@@ -354,7 +354,7 @@ Partial Class MembersFrm
         Me.Panel2.ResumeLayout(False)
         Me.auto_panel.ResumeLayout(False)
         Me.auto_panel.PerformLayout()
-        CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.member_picture, System.ComponentModel.ISupportInitialize).EndInit()
         Me.manual_panel.ResumeLayout(False)
         Me.manual_panel.PerformLayout()
         Me.ResumeLayout(False)
@@ -367,20 +367,20 @@ Partial Class MembersFrm
     Friend WithEvents members_access_lstbox As ListBox
     Friend WithEvents Panel2 As Panel
     Friend WithEvents manual_panel As Panel
-    Friend WithEvents Label4 As Label
+    Friend WithEvents auto_lbl As Label
     Friend WithEvents Confirm_btn As Button
     Friend WithEvents members_cmbx As ComboBox
-    Friend WithEvents TextBox1 As TextBox
+    Friend WithEvents name_txt As TextBox
     Friend WithEvents auto_panel As Panel
     Friend WithEvents validity_info As Label
     Friend WithEvents Label6 As Label
     Friend WithEvents isvalid_lbl As Label
-    Friend WithEvents Label3 As Label
+    Friend WithEvents manual_lbl As Label
     Friend WithEvents member_fullname As Label
     Friend WithEvents member_id As Label
     Friend WithEvents Label2 As Label
     Friend WithEvents Label1 As Label
-    Friend WithEvents PictureBox1 As PictureBox
+    Friend WithEvents member_picture As PictureBox
     Friend WithEvents count_class_lbl As Label
     Friend WithEvents Label5 As Label
 End Class

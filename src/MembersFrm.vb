@@ -53,8 +53,8 @@ Public Class MembersFrm
         auto_panel.Visible = True
         manual_panel.Visible = False
         members_info_lbl.Text = classObj.ClassName + vbCrLf + " "
-        members_info_lbl.Text &= IIf(classObj.ClassFromTime.ToString.Length = 0, "", classObj.ClassFromTime.ToString + "- ")
-        members_info_lbl.Text &= IIf(classObj.ClassToTime.ToString.Length = 0, "", classObj.ClassToTime.ToString + "- ")
+        members_info_lbl.Text &= IIf(classObj.ClassFromTime.Length = 0, "", classObj.ClassFromTime + "- ")
+        members_info_lbl.Text &= IIf(classObj.ClassToTime.Length = 0, "", classObj.ClassToTime + "- ")
 
         LoadCMBX()
 
@@ -117,27 +117,27 @@ Public Class MembersFrm
     ''' Colours the validity strip by issue type: green OK, red INVALID, orange PAYMENT_ISSUE,
     ''' purple FINGER_NOT_DETECTED, yellow INACTIVE, blue ACCESS_DENIED.
     ''' </summary>
-    Private Sub DisplayMemberInfo(ByVal memberID As String, ByVal memberFullName As String, ByVal ismemberValid As Enumerates.MemberIssueType, ByVal memberImage As Drawing.Image)
+    Private Sub DisplayMemberInfo(ByVal memberID As String, ByVal memberFullName As String, ByVal memberIssue As Enumerates.MemberIssueType, ByVal memberImage As Drawing.Image)
         member_id.Text = memberID
         member_fullname.Text = memberFullName
-        PictureBox1.Image = memberImage
-        If ismemberValid = Enumerates.MemberIssueType.OK Then
+        member_picture.Image = memberImage
+        If memberIssue = Enumerates.MemberIssueType.OK Then
             isvalid_lbl.BackColor = Color.Green
             isvalid_lbl.Text = ""
             validity_info.Text = "Welcome!"
-        ElseIf ismemberValid = Enumerates.MemberIssueType.INVALID Then
+        ElseIf memberIssue = Enumerates.MemberIssueType.INVALID Then
             isvalid_lbl.BackColor = Color.Red
             validity_info.Text = "Member not found in system!"
-        ElseIf ismemberValid = Enumerates.MemberIssueType.PAYMENT_ISSUE Then
+        ElseIf memberIssue = Enumerates.MemberIssueType.PAYMENT_ISSUE Then
             isvalid_lbl.BackColor = Color.Orange
             validity_info.Text = "Payment Issue"
-        ElseIf ismemberValid = Enumerates.MemberIssueType.FINGER_NOT_DETECTED Then
+        ElseIf memberIssue = Enumerates.MemberIssueType.FINGER_NOT_DETECTED Then
             isvalid_lbl.BackColor = Color.Purple
             validity_info.Text = "Finger Not Detected !"
-        ElseIf ismemberValid = Enumerates.MemberIssueType.INACTIVE Then
+        ElseIf memberIssue = Enumerates.MemberIssueType.INACTIVE Then
             isvalid_lbl.BackColor = Color.Yellow
             validity_info.Text = "Member is not active"
-        ElseIf ismemberValid = Enumerates.MemberIssueType.ACCESS_DENIED Then
+        ElseIf memberIssue = Enumerates.MemberIssueType.ACCESS_DENIED Then
             isvalid_lbl.BackColor = Color.Blue
             validity_info.Text = "Member access denied"
         End If
@@ -206,7 +206,7 @@ Public Class MembersFrm
     ''' </summary>
     Public Sub MembersDetected(ByVal _memberID As String, Optional ByVal memberName As String = "")
         If Not MainMDL.IsMSOConnected() Then
-            If _memberID = "-1" Or (_memberID.ToString.Length = 0) Then
+            If _memberID = "-1" Or (_memberID.Length = 0) Then
                 members_info_lbl.Text = "Error in detecting finger"
                 Exit Sub
             End If
@@ -291,7 +291,7 @@ Public Class MembersFrm
 
     End Sub
 
-    Private Sub TextBox1_Click(sender As Object, e As EventArgs) Handles TextBox1.Click
+    Private Sub name_txt_Click(sender As Object, e As EventArgs) Handles name_txt.Click
 
         ' Takes the file name without extension, e.g. "C:\Windows\System32\osk.exe" gives "osk".
         Dim osktmp As String = osk.Split("\")(osk.Split("\").Count - 1).Split(".")(0)
@@ -337,7 +337,7 @@ Public Class MembersFrm
         Next
     End Sub
 
-    Private Sub Label4_Click(sender As Object, e As EventArgs) Handles Label4.Click
+    Private Sub auto_lbl_Click(sender As Object, e As EventArgs) Handles auto_lbl.Click
         manual_panel.Visible = False
         auto_panel.Visible = True
     End Sub
@@ -352,7 +352,7 @@ Public Class MembersFrm
                 MembersDetected(row.MemberID, members_cmbx.Text)
                 manual_panel.Visible = False
                 auto_panel.Visible = True
-                TextBox1.Text = ""
+                name_txt.Text = ""
                 LoadCMBX()
                 KillProcess(osk)
             End If
@@ -378,19 +378,19 @@ Public Class MembersFrm
 
     End Sub
 
-    Private Sub Label3_Click_1(sender As Object, e As EventArgs) Handles Label3.Click
+    Private Sub manual_lbl_Click(sender As Object, e As EventArgs) Handles manual_lbl.Click
         auto_panel.Visible = False
         manual_panel.Visible = True
     End Sub
 
-    Private Sub TextBox1_KeyUp(sender As Object, e As KeyEventArgs) Handles TextBox1.KeyUp
+    Private Sub name_txt_KeyUp(sender As Object, e As KeyEventArgs) Handles name_txt.KeyUp
         ' Enter closes the on-screen keyboard.
         If e.KeyCode = Keys.Enter Then
             KillProcess(osk)
         End If
 
         ' KeyUp fires after the key is added to Text, so the filter uses the text as typed.
-        Dim autoSuggestionList As List(Of String) = GetCommon(membersNameList, TextBox1.Text)
+        Dim autoSuggestionList As List(Of String) = GetCommon(membersNameList, name_txt.Text)
         members_cmbx.DataSource = autoSuggestionList
         members_cmbx.Refresh()
     End Sub

@@ -47,13 +47,13 @@ Public Class ClassTests
     Public Sub ManualCheckIn_FiltersTheNamesByWhatIsTyped_AndConfirmChecksIn()
         Dim frm As MembersFrm = OpenClass("7")
         Try
-            Kiosk.Fire(frm, "Label3_Click_1")
+            Kiosk.Fire(frm, "manual_lbl_Click")
             Assert.True(frm.manual_panel.Visible)
             ' Typed on the keyboard: "na " matches Lina Aziz and Dana Saleh, "na s" Dana alone.
             frm.Activate()
-            frm.TextBox1.Focus()
+            frm.name_txt.Focus()
             Process.Start("xdotool", "type --delay 150 ""na s""").WaitForExit(10000)
-            Assert.True(Kiosk.WaitFor(Function() frm.TextBox1.Text = "na s", 5))
+            Assert.True(Kiosk.WaitFor(Function() frm.name_txt.Text = "na s", 5))
             Assert.Equal({"Dana Saleh"}, frm.members_cmbx.DataSource)
             Kiosk.Fire(frm, "Confirm_btn_Click")
             Assert.True(frm.auto_panel.Visible)
