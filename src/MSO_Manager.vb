@@ -6,11 +6,11 @@ Public Class MSO_Manager
     Public matchThread As Threading.Thread = New Threading.Thread(AddressOf Start_Match)
     Event UserDetected(ByVal memberID As String)
     Public MSOConnected As Boolean = False
-    Public ThreadState As Boolean = True
+    Public KeepMatching As Boolean = True
 
     Public Function Start_MSO() As Threading.Thread
         ' A thread can be started only once, so this guard keeps a second call from throwing.
-        If matchThread.ThreadState = Threading.ThreadState.Unstarted = True Then
+        If matchThread.ThreadState = Threading.ThreadState.Unstarted Then
             ' A background thread, so it does not keep the process alive once the main form closes.
             matchThread.IsBackground = True
             matchThread.Start()
@@ -22,9 +22,9 @@ Public Class MSO_Manager
     Private Sub Start_Match()
         Dim success_Match As Integer = 0
         Dim user_match As New CHIPMORPHOMSO.User
-        ' Runs until ThreadState is False. Each pass raises UserDetected on this worker thread, so
+        ' Runs until KeepMatching is False. Each pass raises UserDetected on this worker thread, so
         ' handlers that touch the UI must marshal to it.
-        While ThreadState
+        While KeepMatching
             success_Match = mso.Match(user_match)
             If success_Match = 0 Then
                 RaiseEvent UserDetected(user_match.ID)
@@ -121,10 +121,10 @@ Public Class MSO_Manager
 
     Public Function GetAllUsersFromDatabase() As List(Of Members_Finger_Info)
 
-        Dim txt As String
+        Dim connectionString As String
         Dim usersList As New List(Of Members_Finger_Info)
-        txt = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & MainMDL.GetConf().AccessDB
-        Dim Conn As New Data.OleDb.OleDbConnection(txt)
+        connectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & MainMDL.GetConf().AccessDB
+        Dim Conn As New Data.OleDb.OleDbConnection(connectionString)
         Conn.Open()
 
         Dim strSQL As String

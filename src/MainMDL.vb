@@ -81,14 +81,14 @@ Module MainMDL
         Return Tempstr
     End Function
 
-    Public Function SetRegistry(Key As String, Optional ValIfEmpty As String = "") As String
+    Public Function SetRegistry(Key As String, Optional Value As String = "") As String
 
         Dim AppName As String = "LanraZo"
         Dim SubKey As String = "Configurations"
         Dim Tempstr As String
 
         ' save the value in the registry
-        SaveSetting(AppName, SubKey, Key, ValIfEmpty)
+        SaveSetting(AppName, SubKey, Key, Value)
         Tempstr = GetSetting(AppName, SubKey, Key)
 
         ' return the value to the caller
@@ -145,7 +145,7 @@ Module MainMDL
         End If
         Dim jMember As String
         Dim outputResult As Dictionary(Of String, String)
-        Dim membersDictionary As New List(Of Dictionary(Of String, String))
+        Dim membersList As New List(Of Dictionary(Of String, String))
         For Each line As String In memberLogs
             outputResult = New Dictionary(Of String, String)
 
@@ -154,21 +154,20 @@ Module MainMDL
             outputResult.Add("member_id", line.Split(";")(0))
             outputResult.Add("attended", line.Split(";")(1))
             outputResult.Add("attendance_type", line.Split(";")(2))
-            membersDictionary.Add(outputResult)
+            membersList.Add(outputResult)
 
         Next
-        jMember = Newtonsoft.Json.JsonConvert.SerializeObject(membersDictionary)
+        jMember = Newtonsoft.Json.JsonConvert.SerializeObject(membersList)
 
         PostData.Add("members", jMember)
 
         _server = _config.InsertActivitiesAPI
 
-        Dim _uri As String = _server
 
         Try
 
             Dim strReturnString As String = ""
-            Dim result = Client.UploadValues(_uri, method, PostData)
+            Dim result = Client.UploadValues(_server, method, PostData)
             strReturnString = System.Text.Encoding.UTF8.GetString(result)
             ' The log is deleted only when the reply is "1". Otherwise it is kept, so those lines
             ' are sent again with the next class.
@@ -183,7 +182,7 @@ Module MainMDL
     End Sub
 
     Public Sub GetMemberValidity(_isconnected As Boolean, client As Net.WebClient, method As String, parameters As Specialized.NameValueCollection)
-        Dim _configfile_path As String = Application.StartupPath + "\AppSettings\api_members_validity.txt"
+        Dim _cachefile_path As String = Application.StartupPath + "\AppSettings\api_members_validity.txt"
         Dim _conf As New Configuration
         Dim _api_link As String = ""
         _conf = GetConf()
@@ -204,25 +203,25 @@ Module MainMDL
 
         ' The cache file must already exist, even when offline, because ReadAllText throws if it
         ' is missing.
-        Dim ConfigFileString As String = File.ReadAllText(_configfile_path)
+        Dim CacheFileString As String = File.ReadAllText(_cachefile_path)
 
 
         ' The cache is written with WriteLine, so the file carries a trailing line break that the
         ' response lacks. An identical response therefore still takes the rewrite branch.
-        If ConfigFileString <> strReturnString Then
+        If CacheFileString <> strReturnString Then
             ' Replies of 10 characters or fewer, including the empty string used when offline, are
             ' not cached; the last saved file is parsed instead.
             If strReturnString.Trim.Length > 10 Then
 
                 resultString = strReturnString
-                File.Delete(_configfile_path)
-                File.Create(_configfile_path).Dispose()
+                File.Delete(_cachefile_path)
+                File.Create(_cachefile_path).Dispose()
 
-                Using writer As New System.IO.StreamWriter(_configfile_path, True)
+                Using writer As New System.IO.StreamWriter(_cachefile_path, True)
                     writer.WriteLine(resultString)
                 End Using
             Else
-                resultString = ConfigFileString
+                resultString = CacheFileString
             End If
 
         Else
@@ -270,7 +269,6 @@ Module MainMDL
                 membersValidList.Add(member_id + "," + class_def_id)
             End If
         Next
-        Dim membersDict As New Dictionary(Of String, Members)
 
         ' Every member file is deleted before the rewrite, so a member missing from this response
         ' ends up with no file.
@@ -311,7 +309,7 @@ Module MainMDL
 
                         ' Each member file holds that member's class ids joined by ";", for
                         ' example "7;12;15" on one line.
-                        Dim line As String = String.Join(";", scheduleList).ToString()
+                        Dim line As String = String.Join(";", scheduleList)
                         Using writer As New System.IO.StreamWriter(_filePath, True)
                             writer.WriteLine(line)
                         End Using
@@ -323,7 +321,6 @@ Module MainMDL
             End If
             scheduleList.Add(classdef)
 
-            Dim _memberInfo As New Members
 
             previousMemberId = memberId
 
@@ -411,8 +408,8 @@ Module MainMDL
         WebRequest.Method = "HEAD"
 
         Try
-            Using WebResonse As Net.HttpWebResponse = WebRequest.GetResponse()
-                If (WebResonse.StatusCode = Net.HttpStatusCode.OK) Then
+            Using WebResponse As Net.HttpWebResponse = WebRequest.GetResponse()
+                If (WebResponse.StatusCode = Net.HttpStatusCode.OK) Then
                     Return (True)
                 Else
                     Return (False)
@@ -456,7 +453,6 @@ Module MainMDL
                 End If
 
                 Dim resultsDict As New Dictionary(Of Enumerates.INFO_TITLE, String)
-                Dim _uri As String = _api_link
 
                 Try
                     Dim classesBytes As Byte() = client.UploadValues(_conf.ClassesAPI.Trim, method, parameters)
@@ -674,7 +670,6 @@ ReadResults:
             ' One error file is kept per day and appended to. If writing fails, the exception is
             ' shown in a message box.
             Dim filepath As String = Application.StartupPath + "\Trace\Error_" + Now.ToString("dd_MM_yyyy") + ".dat"
-            Dim isFileExists As Boolean = File.Exists(filepath)
             Using writer As New System.IO.StreamWriter(filepath, True)
 
 
@@ -690,7 +685,6 @@ ReadResults:
 
 
             Dim filepath As String = Application.StartupPath + "\Trace\Log_" + Now.ToString("dd_MM_yyyy") + ".dat"
-            Dim isFileExists As Boolean = File.Exists(filepath)
             Using writer As New System.IO.StreamWriter(filepath, True)
 
                 writer.WriteLine(message)
@@ -704,17 +698,17 @@ ReadResults:
     Public Function GetConf() As Configuration
         Dim config As New Configuration
 
-        Dim trace As String = Application.StartupPath + "\AppSettings\conf.txt"
+        Dim confPath As String = Application.StartupPath + "\AppSettings\conf.txt"
         Dim apiClass As String = Application.StartupPath + "\AppSettings\api_class.txt"
         Dim apiMember As String = Application.StartupPath + "\AppSettings\api_members.txt"
         Dim membersValidity As String = Application.StartupPath + "\AppSettings\members\"
 
 
         Dim confFileContent As New List(Of String)
-        confFileContent = File.ReadAllLines(trace).ToList
+        confFileContent = File.ReadAllLines(confPath).ToList
 
 
-        config.ConfigurationPath = trace
+        config.ConfigurationPath = confPath
         config.ConfigurationFileContent = confFileContent
         config.ClassesAPIResultPath = apiClass
         config.MembersAPIResultPath = apiMember
@@ -825,13 +819,13 @@ ReadResults:
         While oDR.Read()
             Dim _Member As New Members_Finger_Info
             Dim vMemberID As String = oDR("Number").ToString
-            Dim vProfessionalMember As List(Of String)
+            Dim vMemberNames As List(Of String)
             ' The first word of the name becomes the first name and the rest becomes the last
             ' name. A one-word name gives an empty last name.
-            vProfessionalMember = oDR("name").ToString.Split().ToList
-            Dim vMemberFName As String = vProfessionalMember(0)
-            vProfessionalMember.RemoveAt(0)
-            Dim vMemberLName As String = String.Join(" ", vProfessionalMember)
+            vMemberNames = oDR("name").ToString.Split().ToList
+            Dim vMemberFName As String = vMemberNames(0)
+            vMemberNames.RemoveAt(0)
+            Dim vMemberLName As String = String.Join(" ", vMemberNames)
             ' Rows where either fingerprint template is null are left out of the list.
             If Not IsDBNull(oDR("fingerpk1")) And Not IsDBNull(oDR("fingerpk2")) Then
                 Dim oImage1 As Byte() = oDR("fingerpk1")
