@@ -151,8 +151,6 @@ Public Class MembersFrm
         Application.DoEvents()
         Threading.Thread.Sleep(50)
 
-        Dim filePath As String = Application.StartupPath + "\Trace\tmp.txt"
-        Dim lst As New List(Of String)
         ' ID "0" marks an unknown member or an undetected finger, so those results are never
         ' listed or counted.
         If memberID.Trim = "0" Then
@@ -213,7 +211,6 @@ Public Class MembersFrm
         End If
 
         Application.DoEvents()
-        Dim isOK As Boolean = False
         Dim issueType As Enumerates.MemberIssueType = Enumerates.MemberIssueType.None
         Dim fname As String = ""
         Dim lname As String = ""
@@ -329,7 +326,6 @@ Public Class MembersFrm
     ''' Kills every process whose name contains "osk", matched by name rather than by path.
     ''' </summary>
     Private Sub KillProcess(ByVal path As String)
-        Dim processList As New List(Of Process)
         For Each proc As Process In System.Diagnostics.Process.GetProcesses()
             If proc.ProcessName.Contains("osk") Then
                 proc.Kill()

@@ -13,22 +13,22 @@ Public Class SettingsFrm
         Dim filePath As String = String.Empty
         filePath = myConf.ConfigurationPath
         AllLines = myConf.ConfigurationFileContent
-        Dim indexOfAPP As Integer = -1
+        Dim indexOfFirstUse As Integer = -1
 
 
         For Each L In AllLines
             ' The key is the text before the first ";" and is compared case-insensitively. If
             ' several lines match, the last one wins.
             If (L.Split(";")(0).ToLower = "first_use") Then
-                indexOfAPP = AllLines.IndexOf(L)
+                indexOfFirstUse = AllLines.IndexOf(L)
             End If
         Next
 
         ' Without a first_use line nothing is written and the process keeps running, although
         ' matching has already stopped.
-        If indexOfAPP > -1 Then
+        If indexOfFirstUse > -1 Then
             ' The line becomes "first_use;1".
-            AllLines(indexOfAPP) = "first_use" & ";" & 1
+            AllLines(indexOfFirstUse) = "first_use" & ";" & 1
             IO.File.Delete(filePath)
             Threading.Thread.Sleep(500)
             IO.File.Create(filePath).Dispose()

@@ -47,10 +47,8 @@ Public Class UpdatingFrm
                     namevaluecoll.Add("member_id", memb)
                     namevaluecoll.Add("class_def_id", ClassDef)
 
-                    IsMemberValidAPIServer = myConf.IsMemberValidAPI
-                    Dim APIServer As String = IsMemberValidAPIServer
                     Try
-                        Dim response As Byte() = myClient.UploadValues(APIServer, method, namevaluecoll)
+                        Dim response As Byte() = myClient.UploadValues(IsMemberValidAPIServer, method, namevaluecoll)
                         myClient.Dispose()
                         ReplyJsonString = System.Text.Encoding.UTF8.GetString(response)
                         Dim result = JsonConvert.DeserializeObject(Of ClassValidReplyList)(ReplyJsonString)
