@@ -163,7 +163,6 @@ Module MainMDL
 
         _server = _config.InsertActivitiesAPI
 
-
         Try
 
             Dim strReturnString As String = ""
@@ -321,7 +320,6 @@ Module MainMDL
             End If
             scheduleList.Add(classdef)
 
-
             previousMemberId = memberId
 
         Next
@@ -427,7 +425,6 @@ Module MainMDL
         Try
             Dim classesResult As String = String.Empty
             Dim membersResult As String = String.Empty
-            Dim _api_link As String = ""
             Dim _isconnected As Boolean = False
             _isconnected = CheckConnection(_conf.ApiServer)
 
@@ -445,12 +442,6 @@ Module MainMDL
                 ' endpoints.
                 parameters.Add("token", "YOUR_API_TOKEN")
                 parameters.Add("p_date", Now.ToString("yyyy-MM-dd"))
-
-                If info_Type = Enumerates.INFO_TITLE.CLASSES Or info_Type = Enumerates.INFO_TITLE.INSTRUCTORS Then
-                    _api_link = _conf.ClassesAPI
-                ElseIf info_Type = Enumerates.INFO_TITLE.MEMBERS Then
-                    _api_link = _conf.MembersAPI
-                End If
 
                 Dim resultsDict As New Dictionary(Of Enumerates.INFO_TITLE, String)
 
